@@ -1,0 +1,430 @@
+Imports System.Net
+
+Partial Public Class Form1
+    Inherits System.Windows.Forms.Form
+
+    Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        Try
+
+            If My.Computer.FileSystem.
+                FileExists("update.bat") Then
+                My.Computer.FileSystem.
+                    DeleteFile("update.bat")
+            End If
+            If My.Computer.FileSystem.
+            FileExists(My.Application.Info.DirectoryPath + "/costlist.tkf") Then
+                Dim list = My.Computer.FileSystem.
+                    ReadAllText(My.Application.Info.DirectoryPath + "/costlist.tkf").
+                    Split(Chr(2))
+                For i As Int16 = 0 To list.Count - 1
+                    über.Add(list(i).Split(Chr(5))(0), list(i).Split(Chr(5))(1))
+                Next
+            End If
+            If My.Computer.FileSystem.
+                FileExists("deflist.tkf") Then
+                ListBox2.Items.
+                    AddRange(My.Computer.FileSystem.
+                        ReadAllText("deflist.tkf").Split(Chr(2)))
+            End If
+            If My.Computer.FileSystem.
+                FileExists(My.Application.Info.DirectoryPath + "/einst.tkf") Then
+                Dim e1 As String() =
+                    My.Computer.FileSystem.
+                        ReadAllText(My.Application.Info.DirectoryPath + "/einst.tkf").Split(Chr(2))
+                sets.defacc = e1(0)
+                sets.lan = e1(1)
+                sets.seite = e1(2)
+                sets.sound = e1(3)
+            Else
+                sets.defacc = ""
+                Dim dfds As String() =
+                    IO.Directory.GetFiles(My.Application.Info.DirectoryPath)
+                Dim lanio As New List(Of String)
+                For i As Int16 = 0 To dfds.Count - 1
+                    lanio.Add(dfds(i))
+                Next
+                If lanio.Count > 0 Then
+                    My.Computer.Network.
+                        DownloadFile("http://updates.example/ttin.txt", "ttin.txt", "", "", False, 500, True)
+                    ComboBox9.Items.AddRange(My.Computer.FileSystem.
+                    ReadAllText("ttin.txt").
+                    Split(Chr(124)))
+
+                    Panel10.Visible = True
+                    Panel10.BringToFront()
+                End If
+                sets.seite = True
+                sets.sound = True
+                Exit Sub
+            End If
+            If My.Computer.FileSystem.
+                FileExists(sets.lan) Then
+                Dim langeban As String =
+                    My.Computer.FileSystem.
+                        ReadAllText(sets.lan, System.Text.Encoding.Default)
+                Dim lA As New List(Of String)
+                padd = langeban
+                lA = langeban.Split(Chr(36))(0).
+                    Split(Chr(13)).ToList
+                If lA.Count > 0 Then
+                    Me.Text = lA(0)
+                End If
+                For i As Integer = 0 To Controls.Count - 1
+                    If Controls(i).HasChildren Then
+                        For o As Integer = 0 To Controls(i).Controls.Count - 1
+                            If Controls(i).Controls(o).HasChildren Then
+                                For u As Integer = 0 To Controls(i).Controls(o).Controls.Count - 1
+                                    If Val(Controls(i).Controls(o).Controls(u).Text) > 0 And
+                                    lA.Count > Val(Controls(i).Controls(o).Controls(u).Text) Then
+                                        Controls(i).Controls(o).Controls(u).Text =
+                                    lA(Controls(i).Controls(o).Controls(u).Text).Trim(Chr(10))
+                                    End If
+                                Next
+                            End If
+                            If Val(Controls(i).Controls(o).Text) > 0 And
+                                lA.Count > Val(Controls(i).Controls(o).Text) Then
+                                Controls(i).Controls(o).Text =
+                                    lA(Controls(i).Controls(o).Text).Trim(Chr(10))
+                            End If
+                        Next
+                    End If
+                    If Val(Controls(i).Text) > 0 And
+                        lA.Count > Val(Controls(i).Text) Then
+                        Controls(i).Text =
+                                    lA(Controls(i).Text).Trim(Chr(10))
+                    End If
+                Next
+
+                basestr = langeban.Split(Chr(36))(1).Split(Chr(13)).ToList
+                For i As Integer = 0 To basestr.Count - 1
+                    basestr(i) = basestr(i).Trim(Chr(10))
+                Next
+
+                Dim gebaede As New List(Of String)
+                gebaede = langeban.Split(Chr(36))(2).Split(Chr(13)).ToList
+                For i As Integer = 0 To gebaede.Count - 2
+                    ComboBox1.Items.Add(gebaede(i).Trim(Chr(10)))
+                Next
+                Dim geb As String() =
+                    langeban.Split(Chr(36))(3).Split(Chr(13))
+                For i As Integer = 0 To geb.Count - 1
+                    gebaude.Add(geb(i).Trim(Chr(10)))
+                Next
+                Dim tru As String() =
+                    langeban.Split(Chr(36))(4).Split(Chr(13))
+                For i As Integer = 0 To tru.Count - 1
+                    truppens.Add(tru(i).Trim(Chr(10)))
+                Next
+                Dim rd As String() =
+                    langeban.Split(Chr(36))(5).Split(Chr(13))
+                For i As Integer = 0 To rd.Count - 1
+                    radio.Add(rd(i).Split(Chr(124))(0).Trim(Chr(10)),
+                    {rd(i).Split(Chr(124))(1).Trim(Chr(10)),
+                    rd(i).Split(Chr(124))(2).Trim(Chr(10))})
+                Next
+            End If
+            If My.Computer.FileSystem.
+                FileExists("coks.tkf") Then
+                While WebBrowser1.Document Is Nothing
+                    Application.DoEvents()
+                End While
+                WebBrowser1.Document.Cookie =
+                    My.Computer.FileSystem.
+                        ReadAllText("coks.tkf")
+            End If
+            If My.Computer.FileSystem.
+                FileExists("aktub.tkf") Then
+                Dim load =
+                My.Computer.FileSystem.
+                    ReadAllText("aktub.tkf").
+                    Split(Chr(5))
+                For i As Int16 = 0 To load.Count - 2
+                    cost(0) = 123
+                    cost(1) = load(i).Split(Chr(3))(0)
+                    cost(2) = load(i).Split(Chr(3))(1)
+                    Button12_Click(Button12, EventArgs.Empty)
+                Next
+                cost(0) = ""
+            End If
+            If My.Computer.FileSystem.
+                FileExists("def.tkf") Then
+                deflist = My.Computer.FileSystem.
+                    ReadAllText("def.tkf").Split(Chr(2)).ToList
+                atter()
+            End If
+            If sets.defacc <> "" Then
+                ComboBox2.SelectedItem = sets.defacc
+            Else
+                ComboBox2.SelectedIndex = 0
+            End If
+            switcher()
+
+            Try
+                Dim httpreq As HttpWebRequest = WebRequest.Create("http://updates.example/ttkup.txt")
+                Dim httpres As HttpWebResponse = httpreq.GetResponse()
+                Dim sr As New IO.StreamReader(httpres.GetResponseStream())
+                Dim newUpdate As New Version(sr.ReadToEnd())
+                If newUpdate > My.Application.Info.Version Then
+                    If (MsgBox(basestr(34), MsgBoxStyle.YesNo) = MsgBoxResult.Yes) Then
+                        My.Computer.Network.DownloadFile("http://updates.example/Traviankit.exe",
+                                            My.Application.Info.DirectoryPath + "\" + "TK_Up.ttk", "", "", True, 500, True)
+                        My.Computer.FileSystem.WriteAllBytes("upp.exe", My.Resources.tkup, False)
+                        Dim x As New Process
+                        x.StartInfo.FileName = "upp.exe"
+                        x.Start()
+                        Me.Close()
+                    End If
+                End If
+            Catch ex As Exception
+            End Try
+        Catch ex As Exception
+            MsgBox("An unexpected Error occupied! " &
+                ex.ToString)
+        End Try
+    End Sub
+    Public Sub switcher()
+        Try
+            If sets.seite Then
+                Panel1.Dock = DockStyle.Left
+                Panel3.Dock = DockStyle.Right
+                PictureBox2.Left = Panel1.Width
+                PictureBox2.BackgroundImage = My.Resources.leisteR
+            Else
+                Panel1.Dock = DockStyle.Right
+                Panel3.Dock = DockStyle.Left
+                PictureBox2.Left = Panel3.Width
+                PictureBox2.BackgroundImage = My.Resources.leisteL
+            End If
+        Catch ex As Exception
+            MsgBox(basestr(26) & ex.ToString)
+        End Try
+    End Sub
+
+    Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
+        Try
+            If Not ComboBox2.Items.
+                Contains(ComboBox2.Text) Then
+                If (MsgBox(basestr(0), MsgBoxStyle.YesNo) = MsgBoxResult.Yes) Then
+                    deflist.Add(ComboBox2.Text)
+                    atter()
+                End If
+            End If
+
+            WebBrowser1.Navigate("http://" & ComboBox2.Text)
+
+        Catch ex As Exception
+            MsgBox(basestr(26) & ex.ToString)
+        End Try
+    End Sub
+
+    Public Sub atter()
+        Try
+            For i As Int16 = 0 To deflist.Count - 1
+                If Not ComboBox2.Items.
+                    Contains(deflist(i)) Then
+                    ComboBox2.Items.Add(deflist(i))
+                End If
+            Next
+        Catch ex As Exception
+            MsgBox(basestr(26) & ex.ToString)
+        End Try
+    End Sub
+
+    Private Sub ComboBox2_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles ComboBox2.KeyDown
+        Try
+            If e.KeyCode = Keys.Enter Then
+                Button3_Click(Button3, EventArgs.Empty)
+            End If
+        Catch ex As Exception
+            MsgBox(basestr(26) & ex.ToString)
+        End Try
+    End Sub
+
+    Private Sub ComboBox2_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBox2.SelectedIndexChanged
+        Try
+            WebBrowser1.Navigate("http://" & ComboBox2.Text & "/dorf1.php")
+        Catch ex As Exception
+            MsgBox(basestr(26) & ex.ToString)
+        End Try
+    End Sub
+
+    Private Sub PictureBox2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PictureBox2.Click
+        sndrex.Dispose()
+        If Panel1.Width = 0 Then
+            richtung = True
+            sndrex.Stream = My.Resources.door_creak_1
+        Else
+            richtung = False
+            sndrex.Stream = My.Resources.crunch
+        End If
+        If sets.sound Then sndrex.Play()
+
+        zoomer = 0
+        zwi = 0
+        Timer1.Start()
+    End Sub
+
+    Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick
+        Try
+            Form1_SizeChanged(Me, EventArgs.Empty)
+            If sets.seite Then
+                If richtung Then
+                    If Panel1.Width >= 216 Then
+                        Timer1.Stop()
+                    End If
+                    If Panel1.Width > 195 Then
+                        If zwi = 0 Then
+                            zwi = Panel1.Width
+                        End If
+                        zoomer += 10
+                        Panel1.Width = Math.
+                            Round(Math.
+                            Sqrt(zoomer)) _
+                            + zwi
+                    Else
+                        Panel1.Width += 10
+                    End If
+                    PictureBox2.Left = Panel1.Width
+                    Panel3.Width = Me.Width - Panel1.Width - PictureBox2.Width - 8
+                Else
+                    If Panel1.Width = 0 Then
+                        Timer1.Stop()
+                    End If
+                    If Panel1.Width < 20 Then
+                        If zwi = 0 Then
+                            zwi = Panel1.Width
+                        End If
+                        zoomer += 10
+                        Panel1.Width = zwi - Math.
+                            Round(Math.
+                                Sqrt(zoomer))
+
+                    Else
+                        Panel1.Width -= 10
+                    End If
+                    PictureBox2.Left = Panel1.Width
+                    Panel3.Width = Me.Width - PictureBox2.Width - 8 - Panel1.Width
+                End If
+            ElseIf Not sets.seite Then
+                If richtung Then
+                    If Panel1.Width >= 216 Then
+                        Timer1.Stop()
+                    End If
+                    If Panel1.Width > 195 Then
+                        If zwi = 0 Then
+                            zwi = Panel1.Width
+                        End If
+                        zoomer += 10
+                        Panel1.Width = Math.
+                            Round(Math.
+                            Sqrt(zoomer)) _
+                            + zwi
+                    Else
+                        Panel1.Width += 10
+                    End If
+                    Panel3.Width = Me.Width - Panel1.Width - PictureBox2.Width - 8
+                    PictureBox2.Left = Panel3.Width
+                Else
+                    If Panel1.Width = 0 Then
+                        Timer1.Stop()
+                    End If
+                    If Panel1.Width < 20 Then
+                        If zwi = 0 Then
+                            zwi = Panel1.Width
+                        End If
+                        zoomer += 10
+                        Panel1.Width = zwi - Math.
+                            Round(Math.
+                                Sqrt(zoomer))
+
+                    Else
+                        Panel1.Width -= 10
+                    End If
+                    Panel3.Width = Me.Width - PictureBox2.Width - 8 - Panel1.Width
+                    PictureBox2.Left = Panel3.Width
+                End If
+            End If
+        Catch ex As Exception
+            MsgBox(basestr(26) & ex.ToString)
+        End Try
+    End Sub
+
+    Private Sub Form1_SizeChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.SizeChanged
+        Try
+            PictureBox2.Height = Me.Height
+            PictureBox2.Left = Panel1.Width
+            Panel3.Width =
+        Me.Width - PictureBox2.Width - 8 - Panel1.Width
+            WebBrowser1.Height = Panel3.Height - PictureBox10.Height - 4
+            TextBox16.Width = Panel7.Width - TextBox16.Left - PictureBox12.Width
+            PictureBox12.Left =
+                Panel7.Width - PictureBox12.Width
+            Panel8.Height = Me.Height - Panel8.Top
+            ListBox2.Height = Panel8.Height - ListBox2.Top - 40
+            switcher()
+        Catch ex As Exception
+            MsgBox(basestr(26) & ex.ToString)
+        End Try
+    End Sub
+
+    Private Sub ComboBox1_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBox1.SelectedIndexChanged
+        Try
+            Panel2.Visible = False
+            Panel4.Visible = False
+            Panel5.Visible = False
+            Panel6.Visible = False
+            Panel8.Visible = False
+            Panel9.Visible = False
+            Panel11.Visible = False
+
+            Select Case ComboBox1.SelectedIndex
+                Case 0
+                    Panel2.Visible = True
+                Case 1
+                    Panel5.Visible = True
+                    RadioButton1.Checked = True
+                Case Is = ComboBox1.Items.Count - 1
+                    ComboBox4.Items.Clear()
+                    ComboBox3.Items.Clear()
+                    Panel4.Visible = True
+                    Dim dateien As String() =
+                        IO.Directory.GetFiles(My.Application.Info.DirectoryPath)
+                    For i As Integer = 0 To dateien.Count - 1
+                        Dim finfo As New IO.FileInfo(dateien(i))
+                        If finfo.Extension = ".lan" Then
+                            ComboBox4.Items.Add(finfo.Name)
+                            ComboBox4.SelectedItem = sets.lan
+                        End If
+                    Next
+                    For i As Int16 = 0 To ComboBox2.Items.Count - 1
+                        ComboBox3.Items.Add(ComboBox2.Items(i))
+                    Next
+                    If sets.defacc <> "" Then
+                        ComboBox3.SelectedItem = sets.defacc
+                        CheckBox3.Checked = True
+                    Else
+                        CheckBox3.Checked = False
+                    End If
+                    CheckBox1.Checked = sets.sound
+                    CheckBox2.Checked = sets.seite
+                Case 2
+                    Panel6.Visible = True
+                    RadioButton3.Checked = True
+                    ComboBox7.Items.AddRange({basestr(7), basestr(8), basestr(9)})
+                    ComboBox7.SelectedIndex = 0
+                Case 3
+                    Panel8.Visible = True
+                    auter()
+                    lister()
+                Case 4
+                    Panel9.Visible = True
+                    RadioButton5.Checked = True
+                Case 5
+                    Panel11.Visible = True
+            End Select
+        Catch ex As Exception
+            MsgBox(basestr(26) & ex.ToString)
+        End Try
+    End Sub
+
+End Class
