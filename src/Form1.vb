@@ -17,11 +17,20 @@ Partial Public Class Form1
     Private tex As List(Of String)
     Public te As Boolean
     Public basestr As List(Of String)
-    Private deflist As List(Of String)
+    Private deflist As New List(Of String)
     Private sets As einst
-    Private über As Dictionary(Of String, String)
-    Private labs As List(Of Label)
-    Private cooks As List(Of String)
+    Private über As New Dictionary(Of String, String)
+    Private labs As New List(Of Label)
+    Private cooks As New List(Of String)
+    Private padd As String
+    Private gebaude As New List(Of String)
+    Private truppens As New List(Of String)
+    Private radio As New Dictionary(Of String, String())
+    Private cost(2) As String
+    Private sndrex As New Media.SoundPlayer
+    Private richtung As Boolean
+    Private zoomer As Integer
+    Private zwi As Integer
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         Try
@@ -192,5 +201,44 @@ Partial Public Class Form1
         End Try
     End Sub
 
+
+    Public Sub auter()
+        ' Opening tool 3 on a page that is already loaded starts the tour of ListBox2.
+        If WebBrowser1.Url IsNot Nothing And Timer3.Enabled = False Then Timer3.Start()
+    End Sub
+
+    Public Sub lister()
+        ListBox1.Items.Clear()
+        If tex IsNot Nothing Then ListBox1.Items.AddRange(tex.ToArray)
+    End Sub
+
+    Private Sub Button12_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button12.Click
+        Try
+            ' cost(0) = "123" marks an entry restored from aktub.tkf, otherwise the current session is kept.
+            Dim lab As New Label
+            If cost(0) = "123" Then
+                lab.Text = cost(1)
+                cooks.Add(cost(2))
+            Else
+                lab.Text = ComboBox2.Text
+                cooks.Add(WebBrowser1.Document.Cookie)
+            End If
+            lab.SetBounds(0, labs.Count * 22, 190, 20)
+            AddHandler lab.Click, AddressOf Account_Click
+            labs.Add(lab)
+            Panel12.Controls.Add(lab)
+        Catch ex As Exception
+            MsgBox(basestr(26) & ex.ToString)
+        End Try
+    End Sub
+
+    Private Sub Account_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        Try
+            WebBrowser1.Document.Cookie = cooks(labs.IndexOf(sender))
+            WebBrowser1.Navigate("http://" & sender.Text & "/dorf1.php")
+        Catch ex As Exception
+            MsgBox(basestr(26) & ex.ToString)
+        End Try
+    End Sub
 
 End Class

@@ -1,0 +1,42 @@
+Imports Travian_Toolkit
+
+' Starts the program's window the way the program does, in the build folder, and answers its message boxes.
+Module Helpers
+    Public Answers As New List(Of String)
+
+    Public Function Dir() As String
+        Return Path.GetDirectoryName(GetType(Form1).Assembly.Location)
+    End Function
+
+    ' Writes einst.tkf for the given language and removes every other state file.
+    Public Sub Prepare(ByVal lan As String, Optional ByVal seite As Boolean = True)
+        Directory.SetCurrentDirectory(Dir())
+        For Each f In {"aktub.tkf", "costlist.tkf", "deflist.tkf", "coks.tkf", "def.tkf", "einst.tkf", "ttin.txt"}
+            File.Delete(f)
+        Next
+        If lan <> "" Then File.WriteAllText("einst.tkf", "" & Chr(2) & lan & Chr(2) & seite & Chr(2) & "False")
+    End Sub
+
+    ' A new main window, created and shown as the program does it.
+    Public Function Open() As Form1
+        Travian_Toolkit.My.MyProject.Forms.Form1 = Nothing
+        Dim frm As Form1 = Travian_Toolkit.My.MyProject.Forms.Form1
+        frm.Show()
+        Application.DoEvents()
+        Return frm
+    End Function
+
+    ' Answers each message box that opens with the given result, keeping its text in Answers.
+    Public Sub Answer(ByVal result As DialogResult)
+        Dim t As New Timer With {.Interval = 50}
+        AddHandler t.Tick, Sub()
+                               For Each f As Form In Application.OpenForms.Cast(Of Form).ToList
+                                   If f.Modal Then
+                                       Answers.Add(String.Join(" ", f.Controls.Cast(Of Control).Select(Function(c) c.Text)) & f.Text)
+                                       f.DialogResult = result
+                                   End If
+                               Next
+                           End Sub
+        t.Start()
+    End Sub
+End Module
