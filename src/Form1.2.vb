@@ -167,7 +167,7 @@ Partial Public Class Form1
                 If newUpdate > My.Application.Info.Version Then
                     If (MsgBox(basestr(34), MsgBoxStyle.YesNo) = MsgBoxResult.Yes) Then
                         My.Computer.Network.DownloadFile("http://updates.example/Traviankit.exe",
-                                            My.Application.Info.DirectoryPath + "\" + "TK_Up.ttk", "", "", True, 500, True)
+                                            My.Application.Info.DirectoryPath + "\" + "TK_Up.ttk", "", "", False, 500, True)
                         My.Computer.FileSystem.WriteAllBytes("upp.exe", My.Resources.tkup, False)
                         Dim x As New Process
                         x.StartInfo.FileName = "upp.exe"
@@ -424,6 +424,19 @@ Partial Public Class Form1
             End Select
         Catch ex As Exception
             MsgBox(basestr(26) & ex.ToString)
+        End Try
+    End Sub
+
+    Private Sub Button11_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button11.Click
+        Try
+            My.Computer.Network.DownloadFile("http://updates.example/" & ComboBox9.Text, ComboBox9.Text, "", "", False, 500, True)
+            sets.lan = ComboBox9.Text
+            Panel10.Visible = False
+            ' Saving and loading again shows the chosen language at once.
+            Form1_FormClosing(Me, Nothing)
+            Form1_Load(Me, EventArgs.Empty)
+        Catch ex As Exception
+            MsgBox("An unexpected Error occupied! " & ex.ToString)
         End Try
     End Sub
 

@@ -1,8 +1,27 @@
 Imports Travian_Toolkit
+Imports StandIn
 
 ' Starts the program's window the way the program does, in the build folder, and answers its message boxes.
 Module Helpers
     Public Answers As New List(Of String)
+    Public Game As Server = StartServer()
+
+    ' The stand-in server on a free loopback port, serving copies of the language files; every
+    ' request of the program goes to it as the start command's http_proxy sends them.
+    Private Function StartServer() As Server
+        Dim l As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        l.Start()
+        Dim port = CType(l.LocalEndpoint, Net.IPEndPoint).Port
+        l.Stop()
+        Dim files = Path.Combine(Path.GetTempPath(), "lan" & port)
+        Directory.CreateDirectory(files)
+        For Each f In Directory.GetFiles(Dir(), "*.lan")
+            File.Copy(f, Path.Combine(files, Path.GetFileName(f)), True)
+        Next
+        Net.WebRequest.DefaultWebProxy = New Net.WebProxy("127.0.0.1", port)
+        Answer(DialogResult.No)
+        Return New Server({"port=" & port, "files=" & files, "version=" & GetType(Form1).Assembly.GetName.Version.ToString})
+    End Function
 
     Public Function Dir() As String
         Return Path.GetDirectoryName(GetType(Form1).Assembly.Location)
@@ -27,13 +46,15 @@ Module Helpers
     End Function
 
     ' Answers each message box that opens with the given result, keeping its text in Answers.
+    Public Reply As DialogResult
     Public Sub Answer(ByVal result As DialogResult)
+        Reply = result
         Dim t As New Timer With {.Interval = 50}
         AddHandler t.Tick, Sub()
                                For Each f As Form In Application.OpenForms.Cast(Of Form).ToList
                                    If f.Modal Then
                                        Answers.Add(String.Join(" ", f.Controls.Cast(Of Control).Select(Function(c) c.Text)) & f.Text)
-                                       f.DialogResult = result
+                                       f.DialogResult = Reply
                                    End If
                                Next
                            End Sub
