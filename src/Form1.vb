@@ -67,7 +67,7 @@ Partial Public Class Form1
                 response = CType(request.GetResponse, HttpWebResponse)
                 sr = New StreamReader(response.GetResponseStream)
                 HTML = sr.ReadToEnd
-                If Not HTML.Contains("<p class=""f10"">") Then Exit For
+                If HTML.Contains("<p class=""f10"">") Then Exit For
             Next
             If HTML.Contains("login.gif") Then
                 MsgBox(basestr(1))
@@ -129,13 +129,13 @@ Partial Public Class Form1
             Dim dat As Date = Now.Add(T)
             texxt = (basestr(2) & " " & ((dif) - N1.Value) & " " & basestr(3) & " " & T.Days & "d " & T.Hours & ":" & T.Minutes & ":" & T.Seconds & " " & basestr(4) & " " & dat.Day & "." & dat.Month & "." & dat.Year & " " & dat.Hour & ":" & dat.Minute & ":" & dat.Second)
 
-            ' te records that the window was opened once. Later clicks reload and raise it instead
-            ' of opening another.
+            ' te records that the window was opened once. Later clicks show it again (also after it
+            ' was closed), reload and raise it instead of opening another.
             If te = False Then
-                Dim frm As New Form2
-                frm.Show()
+                Form2.Show()
                 te = True
             Else
+                Form2.Show()
                 Form2.Form2_Load(Form2, EventArgs.Empty)
                 Form2.Activate()
                 Form2.BringToFront()

@@ -53,7 +53,7 @@ Module Helpers
         AddHandler t.Tick, Sub()
                                For Each f As Form In Application.OpenForms.Cast(Of Form).ToList
                                    If f.Modal Then
-                                       Answers.Add(String.Join(" ", f.Controls.Cast(Of Control).Select(Function(c) c.Text)) & f.Text)
+                                       Answers.Add(String.Join(" ", f.GetType.GetFields(Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Select(Function(x) TryCast(x.GetValue(f), String))))
                                        f.DialogResult = Reply
                                    End If
                                Next
