@@ -440,4 +440,20 @@ Partial Public Class Form1
         End Try
     End Sub
 
+    Private Sub PictureBox10_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PictureBox10.Click
+        WebBrowser1.GoBack()
+    End Sub
+
+    Private Sub PictureBox11_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PictureBox11.Click
+        WebBrowser1.GoForward()
+    End Sub
+
+    Private Sub PictureBox12_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PictureBox12.Click
+        WebBrowser1.Navigate(TextBox16.Text)
+    End Sub
+
+    Private Sub TextBox16_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox16.KeyDown
+        If e.KeyCode = Keys.Enter Then PictureBox12_Click(PictureBox12, EventArgs.Empty)
+    End Sub
+
 End Class

@@ -45,6 +45,15 @@ Module Helpers
         Return frm
     End Function
 
+    ' A click or a key on a control, as the user's would reach it.
+    Public Sub Click(ByVal c As Control)
+        GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(c, {EventArgs.Empty})
+    End Sub
+
+    Public Sub Press(ByVal c As Control, ByVal key As Keys)
+        GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(c, {New KeyEventArgs(key)})
+    End Sub
+
     ' Answers each message box that opens with the given result, keeping its text in Answers.
     Public Reply As DialogResult
     Public Sub Answer(ByVal result As DialogResult)
