@@ -456,4 +456,17 @@ Partial Public Class Form1
         If e.KeyCode = Keys.Enter Then PictureBox12_Click(PictureBox12, EventArgs.Empty)
     End Sub
 
+    Private Sub Button4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button4.Click
+        Try
+            ' The language is used from the next start; the side is applied at once.
+            sets.lan = ComboBox4.Text
+            sets.defacc = If(CheckBox3.Checked, ComboBox3.Text, "")
+            sets.sound = CheckBox1.Checked
+            sets.seite = CheckBox2.Checked
+            switcher()
+        Catch ex As Exception
+            MsgBox(basestr(26) & ex.ToString)
+        End Try
+    End Sub
+
 End Class
