@@ -18,6 +18,7 @@ Partial Public Class Form1
                     Split(Chr(2))
                 For i As Int16 = 0 To list.Count - 1
                     über.Add(list(i).Split(Chr(5))(0), list(i).Split(Chr(5))(1))
+                    ComboBox6.Items.Add(list(i).Split(Chr(5))(0))
                 Next
             End If
             If My.Computer.FileSystem.
@@ -464,6 +465,62 @@ Partial Public Class Form1
             sets.sound = CheckBox1.Checked
             sets.seite = CheckBox2.Checked
             switcher()
+        Catch ex As Exception
+            MsgBox(basestr(26) & ex.ToString)
+        End Try
+    End Sub
+
+    ' Seconds as h:mm:ss.
+    Private Function Zeit(ByVal secs As Long) As String
+        Return (secs \ 3600) & ":" & Format(secs \ 60 Mod 60, "00") & ":" & Format(secs Mod 60, "00")
+    End Function
+
+    Private Sub Button5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button5.Click
+        Try
+            ' A new name in ComboBox6 keeps the amounts in the cost list.
+            If ComboBox6.Text <> "" And Not über.ContainsKey(ComboBox6.Text) Then
+                über.Add(ComboBox6.Text, TextBox1.Text & "|" & TextBox2.Text & "|" & TextBox3.Text & "|" & TextBox4.Text)
+                ComboBox6.Items.Add(ComboBox6.Text)
+            End If
+            Dim need As TextBox() = {TextBox1, TextBox2, TextBox3, TextBox4}
+            Dim prod As TextBox() = {TextBox5, TextBox6, TextBox7, TextBox8}
+            Dim wait As Label() = {Label10, Label11, Label12, Label13}
+            Dim longest As Long = 0
+            For i As Integer = 0 To 3
+                wait(i).Tag = CLng(Math.Ceiling(CDbl(need(i).Text) / CDbl(prod(i).Text) * 3600))
+                wait(i).Text = Zeit(wait(i).Tag)
+                longest = Math.Max(longest, wait(i).Tag)
+            Next
+            Label14.Tag = longest
+            Label14.Text = Zeit(longest)
+            Timer2.Start()
+        Catch ex As Exception
+            MsgBox(basestr(26) & ex.ToString)
+        End Try
+    End Sub
+
+    Private Sub Timer2_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer2.Tick
+        Try
+            For Each l As Label In {Label10, Label11, Label12, Label13, Label14}
+                l.Tag = Math.Max(0, l.Tag - 1)
+                l.Text = Zeit(l.Tag)
+            Next
+            If Label14.Tag = 0 Then
+                Timer2.Stop()
+                If CheckBox4.Checked Then My.Computer.Audio.Play(My.Resources.alarm05, AudioPlayMode.Background)
+            End If
+        Catch ex As Exception
+            MsgBox(basestr(26) & ex.ToString)
+        End Try
+    End Sub
+
+    Private Sub ComboBox6_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBox6.SelectedIndexChanged
+        Try
+            Dim amounts As String() = über(ComboBox6.SelectedItem).Split("|"c)
+            Dim need As TextBox() = {TextBox1, TextBox2, TextBox3, TextBox4}
+            For i As Integer = 0 To 3
+                need(i).Text = Val(amounts(i)) * NumericUpDown1.Value
+            Next
         Catch ex As Exception
             MsgBox(basestr(26) & ex.ToString)
         End Try

@@ -54,6 +54,10 @@ Module Helpers
         GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(c, {New KeyEventArgs(key)})
     End Sub
 
+    Public Sub Tick(ByVal t As Timer)
+        GetType(Timer).GetMethod("OnTick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(t, {EventArgs.Empty})
+    End Sub
+
     ' Answers each message box that opens with the given result, keeping its text in Answers.
     Public Reply As DialogResult
     Public Sub Answer(ByVal result As DialogResult)
