@@ -411,6 +411,7 @@ Partial Public Class Form1
                 Case 2
                     Panel6.Visible = True
                     RadioButton3.Checked = True
+                    ComboBox7.Items.Clear()
                     ComboBox7.Items.AddRange({basestr(7), basestr(8), basestr(9)})
                     ComboBox7.SelectedIndex = 0
                 Case 3
@@ -521,6 +522,46 @@ Partial Public Class Form1
             For i As Integer = 0 To 3
                 need(i).Text = Val(amounts(i)) * NumericUpDown1.Value
             Next
+        Catch ex As Exception
+            MsgBox(basestr(26) & ex.ToString)
+        End Try
+    End Sub
+
+    Private Sub ComboBox7_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBox7.SelectedIndexChanged
+        Try
+            ' Ten troops a tribe, in the order of the tribes.
+            CheckedListBox1.Items.Clear()
+            For i As Integer = ComboBox7.SelectedIndex * 10 To ComboBox7.SelectedIndex * 10 + 9
+                CheckedListBox1.Items.Add(truppens(i))
+            Next
+        Catch ex As Exception
+            MsgBox(basestr(26) & ex.ToString)
+        End Try
+    End Sub
+
+    Private Sub Button8_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button8.Click
+        Try
+            TextBox13.Text = Math.Round(Math.Sqrt((CDbl(TextBox11.Text) - CDbl(TextBox9.Text)) ^ 2 + (CDbl(TextBox12.Text) - CDbl(TextBox10.Text)) ^ 2), 2)
+        Catch ex As Exception
+            MsgBox(basestr(26) & ex.ToString)
+        End Try
+    End Sub
+
+    Private Sub Button6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button6.Click
+        Try
+            ' The slowest checked troop sets the speed (fields per hour).
+            Dim speed As Double = CheckedListBox1.CheckedItems.Cast(Of String).Min(Function(t) CDbl(radio(t)(0)))
+            Dim secs As Long = Math.Round(CDbl(TextBox13.Text) / speed * 3600)
+            TextBox14.Text = Zeit(secs)
+            TextBox15.Text = Now.AddSeconds(If(RadioButton4.Checked, 2 * secs, secs)).ToString("HH:mm:ss")
+        Catch ex As Exception
+            MsgBox(basestr(26) & ex.ToString)
+        End Try
+    End Sub
+
+    Private Sub Button7_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button7.Click
+        Try
+            Label21.Text = CheckedListBox1.CheckedItems.Cast(Of String).Sum(Function(t) CLng(radio(t)(1))) * NumericUpDown3.Value
         Catch ex As Exception
             MsgBox(basestr(26) & ex.ToString)
         End Try
