@@ -567,4 +567,39 @@ Partial Public Class Form1
         End Try
     End Sub
 
+    Private Sub TextBox17_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox17.KeyDown
+        If e.KeyCode = Keys.Enter And TextBox17.Text <> "" Then
+            ListBox2.Items.Add(TextBox17.Text)
+            TextBox17.Clear()
+        End If
+    End Sub
+
+    Private Sub ListBox_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles ListBox1.KeyDown, ListBox2.KeyDown
+        Try
+            If sender.SelectedIndex < 0 Then Exit Sub
+            If e.KeyCode = Keys.Delete Then sender.Items.RemoveAt(sender.SelectedIndex)
+            If e.KeyCode = Keys.Enter And sender Is ListBox1 Then
+                WebBrowser1.Navigate("http://" & WebBrowser1.Url.Host & "/dorf1.php?" & ListBox1.SelectedItem)
+            End If
+        Catch ex As Exception
+            MsgBox(basestr(26) & ex.ToString)
+        End Try
+    End Sub
+
+    Private Sub ListBox2_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ListBox2.SelectedIndexChanged
+        Try
+            If ListBox2.SelectedIndex >= 0 Then WebBrowser1.Navigate("http://" & WebBrowser1.Url.Host & "/" & ListBox2.SelectedItem)
+        Catch ex As Exception
+            MsgBox(basestr(26) & ex.ToString)
+        End Try
+    End Sub
+
+    Private Sub Timer3_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer3.Tick
+        ' The next page's DocumentCompleted starts the timer again.
+        Timer3.Stop()
+        If ComboBox1.SelectedIndex = 3 And ListBox2.Items.Count > 0 Then
+            ListBox2.SelectedIndex = (ListBox2.SelectedIndex + 1) Mod ListBox2.Items.Count
+        End If
+    End Sub
+
 End Class
