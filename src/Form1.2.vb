@@ -602,4 +602,55 @@ Partial Public Class Form1
         End If
     End Sub
 
+    Private Sub Button9_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button9.Click
+        Try
+            ' Each countdown <span id="timerN">h:mm:ss</span> of the page becomes a checked alarm at its clock time.
+            Dim parts As String() = WebBrowser1.DocumentText.Replace("<span id=""timer", Chr(2)).Split(Chr(2))
+            For i As Integer = 1 To parts.Count - 1
+                Dim t As String() = parts(i).Substring(parts(i).IndexOf(">") + 1).Split("<"c)(0).Split(":"c)
+                CheckedListBox2.Items.Add(Now.AddSeconds(t(0) * 3600 + t(1) * 60 + t(2)).ToString("yyyy-MM-dd HH:mm:ss"), True)
+            Next
+            Timer4.Start()
+        Catch ex As Exception
+            MsgBox(basestr(26) & ex.ToString)
+        End Try
+    End Sub
+
+    Private Sub ComboBox8_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBox8.SelectedIndexChanged
+        Try
+            My.Computer.Audio.Play(My.Resources.ResourceManager.GetStream(ComboBox8.Text), AudioPlayMode.Background)
+        Catch ex As Exception
+            MsgBox(basestr(26) & ex.ToString)
+        End Try
+    End Sub
+
+    Private Sub Button10_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button10.Click
+        Dim ofd As New OpenFileDialog
+        If ofd.ShowDialog() = DialogResult.OK Then
+            ownsound = ofd.FileName
+            RadioButton6.Checked = True
+        End If
+    End Sub
+
+    Private Sub CheckedListBox2_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles CheckedListBox2.KeyDown
+        If e.KeyCode = Keys.Delete And CheckedListBox2.SelectedIndex >= 0 Then CheckedListBox2.Items.RemoveAt(CheckedListBox2.SelectedIndex)
+    End Sub
+
+    Private Sub Timer4_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer4.Tick
+        Try
+            For i As Integer = 0 To CheckedListBox2.Items.Count - 1
+                If CheckedListBox2.GetItemChecked(i) AndAlso Date.Parse(CheckedListBox2.Items(i)) <= Now Then
+                    CheckedListBox2.SetItemChecked(i, False)
+                    If RadioButton6.Checked Then
+                        AxWindowsMediaPlayer1.URL = ownsound
+                    Else
+                        My.Computer.Audio.Play(My.Resources.ResourceManager.GetStream(ComboBox8.Text), AudioPlayMode.Background)
+                    End If
+                End If
+            Next
+        Catch ex As Exception
+            MsgBox(basestr(26) & ex.ToString)
+        End Try
+    End Sub
+
 End Class

@@ -192,6 +192,7 @@ Partial Class Form1
         Put(RadioButton5, Panel9, 4, 214, 200, "35")
         Put(ComboBox8, Panel9, 4, 240, 204)
         ComboBox8.DropDownStyle = ComboBoxStyle.DropDownList
+        ComboBox8.Items.AddRange({"alarm05", "alarm15", "misc1_22", "Moo_Chris_He_43", "r"})
         Put(RadioButton6, Panel9, 4, 268, 200, "36")
         Put(Button10, Panel9, 4, 294, 204, "37")
         Put(AxWindowsMediaPlayer1, Panel9, 4, 324, 0)

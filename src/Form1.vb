@@ -31,6 +31,7 @@ Partial Public Class Form1
     Private richtung As Boolean
     Private zoomer As Integer
     Private zwi As Integer
+    Private ownsound As String
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         Try

@@ -17,7 +17,7 @@ Public Class Server
         {"villages", "101:Home,102:North,103:South"}, {"points", "2300"}, {"perday", "450"},
         {"residence", ""}, {"palace", "101"}, {"timers", "90,4000"}}
     Public ReadOnly Players As New Dictionary(Of String, Player)
-    Private ReadOnly started As Date = Now
+    Public ReadOnly Started As Date = Now
     Private ReadOnly listener As New HttpListener
 
     Public Sub New(ByVal args As IEnumerable(Of String))
@@ -94,7 +94,7 @@ Public Class Server
         If c.Request.Url.AbsolutePath = "/dorf1.php" Then
             Dim n = 0
             For Each t In Settings("timers").Split(","c)
-                Dim left = TimeSpan.FromSeconds(Math.Max(0, Val(t) - (Now - started).TotalSeconds))
+                Dim left = TimeSpan.FromSeconds(Math.Max(0, Val(t) - (Now - Started).TotalSeconds))
                 n += 1
                 html.Append("<span id=""timer" & n & """>" & Math.Floor(left.TotalHours) & left.ToString("\:mm\:ss") & "</span> ")
             Next
