@@ -608,7 +608,7 @@ Partial Public Class Form1
             Dim parts As String() = WebBrowser1.DocumentText.Replace("<span id=""timer", Chr(2)).Split(Chr(2))
             For i As Integer = 1 To parts.Count - 1
                 Dim t As String() = parts(i).Substring(parts(i).IndexOf(">") + 1).Split("<"c)(0).Split(":"c)
-                CheckedListBox2.Items.Add(Now.AddSeconds(t(0) * 3600 + t(1) * 60 + t(2)).ToString("yyyy-MM-dd HH:mm:ss"), True)
+                CheckedListBox2.SetItemChecked(CheckedListBox2.Items.Add(Now.AddSeconds(t(0) * 3600 + t(1) * 60 + t(2)).ToString("yyyy-MM-dd HH:mm:ss")), True)
             Next
             Timer4.Start()
         Catch ex As Exception

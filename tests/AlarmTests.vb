@@ -12,11 +12,11 @@ Public Class AlarmTests
         frm.ComboBox1.SelectedIndex = 4
         frm.ComboBox8.SelectedIndex = 1
         frm.Button9.PerformClick()
-        Assert.Equal(2, frm.CheckedListBox2.CheckedItems.Count)
+        Assert.Equal({True, True}, {frm.CheckedListBox2.GetItemChecked(0), frm.CheckedListBox2.GetItemChecked(1)})
         Assert.InRange((Date.Parse(frm.CheckedListBox2.Items(1)) - Game.Started.AddSeconds(4000)).TotalSeconds, -2, 2)
         Assert.True(frm.Timer4.Enabled)
         Tick(frm.Timer4)
-        Assert.Equal({frm.CheckedListBox2.Items(1)}, frm.CheckedListBox2.CheckedItems.Cast(Of String))
+        Assert.Equal({False, True}, {frm.CheckedListBox2.GetItemChecked(0), frm.CheckedListBox2.GetItemChecked(1)})
         frm.CheckedListBox2.SelectedIndex = 0
         Press(frm.CheckedListBox2, Keys.Delete)
         Assert.Equal(1, frm.CheckedListBox2.Items.Count)
