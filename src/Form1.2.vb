@@ -644,7 +644,7 @@ Partial Public Class Form1
                     If RadioButton6.Checked Then
                         AxWindowsMediaPlayer1.URL = ownsound
                     Else
-                        My.Computer.Audio.Play(My.Resources.ResourceManager.GetStream(ComboBox8.Text), AudioPlayMode.Background)
+                        ComboBox8_SelectedIndexChanged(ComboBox8, EventArgs.Empty)
                     End If
                 End If
             Next
