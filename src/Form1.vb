@@ -130,13 +130,12 @@ Partial Public Class Form1
             Dim dat As Date = Now.Add(T)
             texxt = (basestr(2) & " " & ((dif) - N1.Value) & " " & basestr(3) & " " & T.Days & "d " & T.Hours & ":" & T.Minutes & ":" & T.Seconds & " " & basestr(4) & " " & dat.Day & "." & dat.Month & "." & dat.Year & " " & dat.Hour & ":" & dat.Minute & ":" & dat.Second)
 
-            ' te records that the window was opened once. Later clicks show it again (also after it
-            ' was closed), reload and raise it instead of opening another.
+            ' The result window is shown (again, also after it was closed); te records that it was
+            ' opened once, so later clicks reload and raise it.
+            Form2.Show()
             If te = False Then
-                Form2.Show()
                 te = True
             Else
-                Form2.Show()
                 Form2.Form2_Load(Form2, EventArgs.Empty)
                 Form2.Activate()
                 Form2.BringToFront()
