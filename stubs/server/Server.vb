@@ -8,15 +8,12 @@ Imports System.Reflection
 Imports System.Text
 
 Public Class Server
-    Public Class Player
-        Public Active As String
-    End Class
-
     Public ReadOnly Settings As New Dictionary(Of String, String) From {
         {"port", "8080"}, {"files", "."}, {"version", ""}, {"exe", "Traviankit.exe"},
         {"villages", "101:Home,102:North,103:South"}, {"points", "2300"}, {"perday", "450"},
         {"residence", ""}, {"palace", "101"}, {"timers", "90,4000"}}
-    Public ReadOnly Players As New Dictionary(Of String, Player)
+    ' The active village of each session (player).
+    Public ReadOnly Players As New Dictionary(Of String, String)
     Public ReadOnly Started As Date = Now
     Private ReadOnly listener As New HttpListener
 
@@ -72,23 +69,23 @@ Public Class Server
             If c.Request.Url.AbsolutePath = "/logout.php" Then Players.Remove(sid) : sid = ""
             If sid = "" Then
                 sid = (Players.Count + 1) & "-" & Guid.NewGuid.ToString("N").Substring(0, 8)
-                Players(sid) = New Player With {.Active = villages(0)(0)}
+                Players(sid) = villages(0)(0)
                 c.Response.Headers.Add("Set-Cookie", "sid=" & sid & "; path=/")
             ElseIf Not Players.ContainsKey(sid) Then
                 Return "<html><body><img src=""img/login.gif""> Login</body></html>"
             End If
         End SyncLock
-        Dim p = Players(sid)
-        If c.Request.QueryString("newdid") IsNot Nothing Then p.Active = c.Request.QueryString("newdid")
-        Dim html As New StringBuilder("<html><body><h1>" & villages.First(Function(v) v(0) = p.Active)(1) & "</h1> player " & sid & "<ul>")
+        If c.Request.QueryString("newdid") IsNot Nothing Then Players(sid) = c.Request.QueryString("newdid")
+        Dim active = Players(sid)
+        Dim html As New StringBuilder("<html><body><h1>" & villages.First(Function(v) v(0) = active)(1) & "</h1> player " & sid & "<ul>")
         For Each v In villages
             html.Append("<li><a href=""dorf1.php?newdid=" & v(0) & """>" & v(1) & "</a></li>")
         Next
         html.Append("</ul>")
         Dim gid = c.Request.QueryString("gid")
         Dim building = If(gid = "25", "residence", If(gid = "26", "palace", ""))
-        If c.Request.Url.AbsolutePath = "/build.php" AndAlso building <> "" AndAlso Settings(building).Split(","c).Contains(p.Active) Then
-            html.Append("<p class=""f10""><b>" & building & "</b> of <b>" & p.Active & "</b>, level <b>10</b>: culture points per day <b>" &
+        If c.Request.Url.AbsolutePath = "/build.php" AndAlso building <> "" AndAlso Settings(building).Split(","c).Contains(active) Then
+            html.Append("<p class=""f10""><b>" & building & "</b> of <b>" & active & "</b>, level <b>10</b>: culture points per day <b>" &
                         Settings("perday") & "</b>, so far <b>" & Settings("points") & "</b></p>")
         End If
         If c.Request.Url.AbsolutePath = "/dorf1.php" Then
