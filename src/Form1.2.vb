@@ -165,6 +165,7 @@ Partial Public Class Form1
                 Dim httpres As HttpWebResponse = httpreq.GetResponse()
                 Dim sr As New IO.StreamReader(httpres.GetResponseStream())
                 Dim newUpdate As New Version(sr.ReadToEnd())
+                httpres.Close()
                 If newUpdate > My.Application.Info.Version Then
                     If (MsgBox(basestr(34), MsgBoxStyle.YesNo) = MsgBoxResult.Yes) Then
                         My.Computer.Network.DownloadFile("http://updates.example/Traviankit.exe",

@@ -58,6 +58,7 @@ Partial Public Class Form1
                 Dim response As HttpWebResponse = CType(request.GetResponse, HttpWebResponse)
                 Dim sr As New StreamReader(response.GetResponseStream)
                 HTML = sr.ReadToEnd
+                response.Close()
                 ' A login image means the session is gone, so the loop stops here and the message
                 ' below reports it.
                 If HTML.Contains("login.gif") Then Exit For
@@ -68,6 +69,7 @@ Partial Public Class Form1
                 response = CType(request.GetResponse, HttpWebResponse)
                 sr = New StreamReader(response.GetResponseStream)
                 HTML = sr.ReadToEnd
+                response.Close()
                 If HTML.Contains("<p class=""f10"">") Then Exit For
             Next
             If HTML.Contains("login.gif") Then
@@ -162,8 +164,8 @@ Partial Public Class Form1
             If My.Computer.FileSystem.FileExists(My.Application.Info.DirectoryPath & "/costlist.tkf") = True Then
                 ' An empty cost list file is removed. It is written again only when über has
                 ' entries.
-                If My.Computer.FileSystem.GetFileInfo("costlist.tkf").Length = 0 Then
-                    My.Computer.FileSystem.DeleteFile("costlist.tkf")
+                If My.Computer.FileSystem.GetFileInfo(My.Application.Info.DirectoryPath & "/costlist.tkf").Length = 0 Then
+                    My.Computer.FileSystem.DeleteFile(My.Application.Info.DirectoryPath & "/costlist.tkf")
                 End If
             End If
             If über.Count <> 0 Then

@@ -39,6 +39,20 @@ Public Class ResourceTests
         frm.Close()
     End Sub
 
+    <Fact>
+    Public Sub AnEmptyCostListIsRemovedWhateverTheWorkingFolder()
+        Prepare("English.lan")
+        Dim frm = Open()
+        File.WriteAllText(Path.Combine(Dir(), "costlist.tkf"), "")
+        Dim other = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "elsewhere")).FullName
+        Directory.SetCurrentDirectory(other)
+        Answers.Clear()
+        frm.Close()
+        Assert.Empty(Answers)
+        Assert.False(File.Exists(Path.Combine(Dir(), "costlist.tkf")))
+        Assert.True(File.Exists(Path.Combine(other, "coks.tkf")))
+    End Sub
+
     <Theory>
     <InlineData("0")>
     <InlineData("")>
