@@ -13,9 +13,9 @@ Partial Public Class Form1
     Friend WithEvents Label32 As System.Windows.Forms.Label
     Friend WithEvents Timer4 As System.Windows.Forms.Timer
 
-    Public texxt As String
-    Private tex As List(Of String)
-    Public te As Boolean
+    Public resultText As String
+    Private villages As List(Of String)
+    Public resultShown As Boolean
     Public basestr As List(Of String)
     Private deflist As New List(Of String)
     Private sets As einst
@@ -39,15 +39,15 @@ Partial Public Class Form1
             Dim server As String = str.Split("/")(2)
             Dim HTML As String
             Dim request As HttpWebRequest
-            ' tex is filled by DocumentCompleted, so a page with "newdid=" links must have loaded
-            ' first. The first pass requests the page without a village parameter; later passes
-            ' append tex(i).
-            For i As Short = 0 To tex.Count - 1
+            ' villages is filled by DocumentCompleted, so a page with "newdid=" links must have
+            ' loaded first. The first pass requests the page without a village parameter; later
+            ' passes append villages(i).
+            For i As Short = 0 To villages.Count - 1
                 If i = 0 Then
                     request = WebRequest.Create("http://" & server & "/build.php?gid=25&s=2")
                 End If
                 If i > 0 Then
-                    request = WebRequest.Create("http://" & server & "/build.php?gid=25&s=2&" & tex(i))
+                    request = WebRequest.Create("http://" & server & "/build.php?gid=25&s=2&" & villages(i))
                 End If
 
 
@@ -77,13 +77,13 @@ Partial Public Class Form1
             ElseIf HTML.Contains("<p class=""f10"">") Then
                 ' The fifth and sixth <b> segments of the page hold the two values. Each is cut at
                 ' its closing </b>.
-                Dim wood As String = HTML.Replace("<b>", Chr(2)).Split(Chr(2))(4)
-                Dim cl As String = HTML.Replace("<b>", Chr(2)).Split(Chr(2))(5)
-                wood = wood.Substring(0, wood.IndexOf("</b>"))
-                cl = cl.Substring(0, cl.IndexOf("</b>"))
-                N1.Value = Val(cl)
-                N2.Value = Val(wood)
-                N3.Value = tex.Count + 1
+                Dim perDay As String = HTML.Replace("<b>", Chr(2)).Split(Chr(2))(4)
+                Dim points As String = HTML.Replace("<b>", Chr(2)).Split(Chr(2))(5)
+                perDay = perDay.Substring(0, perDay.IndexOf("</b>"))
+                points = points.Substring(0, points.IndexOf("</b>"))
+                N1.Value = Val(points)
+                N2.Value = Val(perDay)
+                N3.Value = villages.Count + 1
             Else
                 MsgBox("An unexpected error occupied!")
             End If
@@ -95,19 +95,19 @@ Partial Public Class Form1
     Private Sub WebBrowser1_DocumentCompleted(ByVal sender As System.Object, ByVal e As System.Windows.Forms.WebBrowserDocumentCompletedEventArgs) Handles WebBrowser1.DocumentCompleted
         Try
             If WebBrowser1.DocumentText.Contains("newdid=") Then
-                tex = New List(Of String)
-                Dim anf As String = WebBrowser1.DocumentText
+                villages = New List(Of String)
+                Dim page As String = WebBrowser1.DocumentText
                 ' Splitting on "newdid=" gives one more piece than there are matches, so this runs
                 ' once per link.
-                For i As Short = 0 To anf.Replace("newdid=", Chr(2)).Split(Chr(2)).Count - 2
+                For i As Short = 0 To page.Replace("newdid=", Chr(2)).Split(Chr(2)).Count - 2
 
-                    anf = anf.Substring(anf.IndexOf("newdid="))
+                    page = page.Substring(page.IndexOf("newdid="))
                     ' The stored text keeps the "newdid=" prefix, so it can be appended straight
                     ' to a query string.
-                    tex.Add(anf.Substring(0, anf.IndexOf(CChar(""""))))
+                    villages.Add(page.Substring(0, page.IndexOf("""")))
                     ' Skipping past the current match makes the next IndexOf find the following
                     ' link.
-                    anf = anf.Substring(5)
+                    page = page.Substring(5)
 
                 Next
             End If
@@ -122,21 +122,21 @@ Partial Public Class Form1
 
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
         Try
-            ' Example: N3 = 3 gives 2^2.3 ≈ 4.92, times 1.6 ≈ 7.88, rounded to 8, so dif = 8000
+            ' Example: N3 = 3 gives 2^2.3 ≈ 4.92, times 1.6 ≈ 7.88, rounded to 8, so needed = 8000
             ' points.
-            Dim dif As Long = Math.Round((Math.Pow(N3.Value - 1, 2.3) * 1.6)) * 1000
-            ' N2 is read as a per-day rate, so the days left are turned into seconds. Example: dif
+            Dim needed As Long = Math.Round((Math.Pow(N3.Value - 1, 2.3) * 1.6)) * 1000
+            ' N2 is read as a per-day rate, so the days left are turned into seconds. Example: needed
             ' 8000, N1 2000, N2 3000 gives 2 days. If N2 is zero the division throws and the Catch
             ' shows the message.
-            Dim T As New TimeSpan(0, 0, (((dif) - N1.Value) / N2.Value) * 24 * 60 * 60)
+            Dim T As New TimeSpan(0, 0, ((needed - N1.Value) / N2.Value) * 24 * 60 * 60)
             Dim dat As Date = Now.Add(T)
-            texxt = (basestr(2) & " " & ((dif) - N1.Value) & " " & basestr(3) & " " & T.Days & "d " & T.Hours & ":" & T.Minutes & ":" & T.Seconds & " " & basestr(4) & " " & dat.Day & "." & dat.Month & "." & dat.Year & " " & dat.Hour & ":" & dat.Minute & ":" & dat.Second)
+            resultText = (basestr(2) & " " & (needed - N1.Value) & " " & basestr(3) & " " & T.Days & "d " & T.Hours & ":" & T.Minutes & ":" & T.Seconds & " " & basestr(4) & " " & dat.Day & "." & dat.Month & "." & dat.Year & " " & dat.Hour & ":" & dat.Minute & ":" & dat.Second)
 
-            ' The result window is shown (again, also after it was closed); te records that it was
-            ' opened once, so later clicks reload and raise it.
+            ' The result window is shown (again, also after it was closed); resultShown records that
+            ' it was opened once, so later clicks reload and raise it.
             Form2.Show()
-            If te = False Then
-                te = True
+            If resultShown = False Then
+                resultShown = True
             Else
                 Form2.Form2_Load(Form2, EventArgs.Empty)
                 Form2.Activate()
@@ -211,7 +211,7 @@ Partial Public Class Form1
 
     Public Sub lister()
         ListBox1.Items.Clear()
-        If tex IsNot Nothing Then ListBox1.Items.AddRange(tex.ToArray)
+        If villages IsNot Nothing Then ListBox1.Items.AddRange(villages.ToArray)
     End Sub
 
     Private Sub Button12_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button12.Click

@@ -1,4 +1,4 @@
-' The window that shows the culture point result (Form1.texxt).
+' The window that shows the culture point result (Form1.resultText).
 Public Class Form2
     Inherits System.Windows.Forms.Form
 
@@ -11,6 +11,6 @@ Public Class Form2
     End Sub
 
     Public Sub Form2_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Label1.Text = Form1.texxt
+        Label1.Text = Form1.resultText
     End Sub
 End Class
