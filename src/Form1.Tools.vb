@@ -29,22 +29,18 @@ Partial Public Class Form1
             End If
             If My.Computer.FileSystem.
                 FileExists(My.Application.Info.DirectoryPath + "/einst.tkf") Then
-                Dim e1 As String() =
+                Dim saved As String() =
                     My.Computer.FileSystem.
                         ReadAllText(My.Application.Info.DirectoryPath + "/einst.tkf").Split(Chr(2))
-                sets.defacc = e1(0)
-                sets.lan = e1(1)
-                sets.seite = e1(2)
-                sets.sound = e1(3)
+                sets.defacc = saved(0)
+                sets.lan = saved(1)
+                sets.seite = saved(2)
+                sets.sound = saved(3)
             Else
                 sets.defacc = ""
-                Dim dfds As String() =
+                Dim files As String() =
                     IO.Directory.GetFiles(My.Application.Info.DirectoryPath)
-                Dim lanio As New List(Of String)
-                For i As Int16 = 0 To dfds.Count - 1
-                    lanio.Add(dfds(i))
-                Next
-                If lanio.Count > 0 Then
+                If files.Count > 0 Then
                     My.Computer.Network.
                         DownloadFile("http://updates.example/ttin.txt", "ttin.txt", "", "", False, 500, True)
                     ComboBox9.Items.AddRange(My.Computer.FileSystem.
@@ -60,15 +56,14 @@ Partial Public Class Form1
             End If
             If My.Computer.FileSystem.
                 FileExists(sets.lan) Then
-                Dim langeban As String =
+                Dim language As String =
                     My.Computer.FileSystem.
                         ReadAllText(sets.lan, System.Text.Encoding.Default)
-                Dim lA As New List(Of String)
-                padd = langeban
-                lA = langeban.Split(Chr(36))(0).
+                Dim texts As List(Of String)
+                texts = language.Split(Chr(36))(0).
                     Split(Chr(13)).ToList
-                If lA.Count > 0 Then
-                    Me.Text = lA(0)
+                If texts.Count > 0 Then
+                    Me.Text = texts(0)
                 End If
                 For i As Integer = 0 To Controls.Count - 1
                     If Controls(i).HasChildren Then
@@ -76,48 +71,48 @@ Partial Public Class Form1
                             If Controls(i).Controls(o).HasChildren Then
                                 For u As Integer = 0 To Controls(i).Controls(o).Controls.Count - 1
                                     If Val(Controls(i).Controls(o).Controls(u).Text) > 0 And
-                                    lA.Count > Val(Controls(i).Controls(o).Controls(u).Text) Then
+                                    texts.Count > Val(Controls(i).Controls(o).Controls(u).Text) Then
                                         Controls(i).Controls(o).Controls(u).Text =
-                                    lA(Controls(i).Controls(o).Controls(u).Text).Trim(Chr(10))
+                                    texts(Controls(i).Controls(o).Controls(u).Text).Trim(Chr(10))
                                     End If
                                 Next
                             End If
                             If Val(Controls(i).Controls(o).Text) > 0 And
-                                lA.Count > Val(Controls(i).Controls(o).Text) Then
+                                texts.Count > Val(Controls(i).Controls(o).Text) Then
                                 Controls(i).Controls(o).Text =
-                                    lA(Controls(i).Controls(o).Text).Trim(Chr(10))
+                                    texts(Controls(i).Controls(o).Text).Trim(Chr(10))
                             End If
                         Next
                     End If
                     If Val(Controls(i).Text) > 0 And
-                        lA.Count > Val(Controls(i).Text) Then
+                        texts.Count > Val(Controls(i).Text) Then
                         Controls(i).Text =
-                                    lA(Controls(i).Text).Trim(Chr(10))
+                                    texts(Controls(i).Text).Trim(Chr(10))
                     End If
                 Next
 
-                basestr = langeban.Split(Chr(36))(1).Split(Chr(13)).ToList
+                basestr = language.Split(Chr(36))(1).Split(Chr(13)).ToList
                 For i As Integer = 0 To basestr.Count - 1
                     basestr(i) = basestr(i).Trim(Chr(10))
                 Next
 
-                Dim gebaede As New List(Of String)
-                gebaede = langeban.Split(Chr(36))(2).Split(Chr(13)).ToList
-                For i As Integer = 0 To gebaede.Count - 2
-                    ComboBox1.Items.Add(gebaede(i).Trim(Chr(10)))
+                Dim tools As List(Of String)
+                tools = language.Split(Chr(36))(2).Split(Chr(13)).ToList
+                For i As Integer = 0 To tools.Count - 2
+                    ComboBox1.Items.Add(tools(i).Trim(Chr(10)))
                 Next
                 Dim geb As String() =
-                    langeban.Split(Chr(36))(3).Split(Chr(13))
+                    language.Split(Chr(36))(3).Split(Chr(13))
                 For i As Integer = 0 To geb.Count - 1
                     gebaude.Add(geb(i).Trim(Chr(10)))
                 Next
                 Dim tru As String() =
-                    langeban.Split(Chr(36))(4).Split(Chr(13))
+                    language.Split(Chr(36))(4).Split(Chr(13))
                 For i As Integer = 0 To tru.Count - 1
                     truppens.Add(tru(i).Trim(Chr(10)))
                 Next
                 Dim rd As String() =
-                    langeban.Split(Chr(36))(5).Split(Chr(13))
+                    language.Split(Chr(36))(5).Split(Chr(13))
                 For i As Integer = 0 To rd.Count - 1
                     radio.Add(rd(i).Split(Chr(124))(0).Trim(Chr(10)),
                     {rd(i).Split(Chr(124))(1).Trim(Chr(10)),
@@ -171,9 +166,9 @@ Partial Public Class Form1
                         My.Computer.Network.DownloadFile("http://updates.example/Traviankit.exe",
                                             My.Application.Info.DirectoryPath + "\" + "TK_Up.ttk", "", "", False, 500, True)
                         My.Computer.FileSystem.WriteAllBytes("upp.exe", My.Resources.tkup, False)
-                        Dim x As New Process
-                        x.StartInfo.FileName = "upp.exe"
-                        x.Start()
+                        Dim updater As New Process
+                        updater.StartInfo.FileName = "upp.exe"
+                        updater.Start()
                         Me.Close()
                     End If
                 End If

@@ -22,7 +22,6 @@ Partial Public Class Form1
     Private über As New Dictionary(Of String, String)
     Private labs As New List(Of Label)
     Private cooks As New List(Of String)
-    Private padd As String
     Private gebaude As New List(Of String)
     Private truppens As New List(Of String)
     Private radio As New Dictionary(Of String, String())
