@@ -61,7 +61,7 @@ Partial Public Class Form1
                         ReadAllText(sets.lan, System.Text.Encoding.Default)
                 Dim texts As List(Of String)
                 texts = language.Split(Chr(36))(0).
-                    Split(Chr(13)).ToList
+                    Split(vbCr).ToList
                 If texts.Count > 0 Then
                     Me.Text = texts(0)
                 End If
@@ -73,50 +73,50 @@ Partial Public Class Form1
                                     If Val(Controls(i).Controls(o).Controls(u).Text) > 0 And
                                     texts.Count > Val(Controls(i).Controls(o).Controls(u).Text) Then
                                         Controls(i).Controls(o).Controls(u).Text =
-                                    texts(Controls(i).Controls(o).Controls(u).Text).Trim(Chr(10))
+                                    texts(Controls(i).Controls(o).Controls(u).Text).Trim(vbLf)
                                     End If
                                 Next
                             End If
                             If Val(Controls(i).Controls(o).Text) > 0 And
                                 texts.Count > Val(Controls(i).Controls(o).Text) Then
                                 Controls(i).Controls(o).Text =
-                                    texts(Controls(i).Controls(o).Text).Trim(Chr(10))
+                                    texts(Controls(i).Controls(o).Text).Trim(vbLf)
                             End If
                         Next
                     End If
                     If Val(Controls(i).Text) > 0 And
                         texts.Count > Val(Controls(i).Text) Then
                         Controls(i).Text =
-                                    texts(Controls(i).Text).Trim(Chr(10))
+                                    texts(Controls(i).Text).Trim(vbLf)
                     End If
                 Next
 
-                basestr = language.Split(Chr(36))(1).Split(Chr(13)).ToList
+                basestr = language.Split(Chr(36))(1).Split(vbCr).ToList
                 For i As Integer = 0 To basestr.Count - 1
-                    basestr(i) = basestr(i).Trim(Chr(10))
+                    basestr(i) = basestr(i).Trim(vbLf)
                 Next
 
                 Dim tools As List(Of String)
-                tools = language.Split(Chr(36))(2).Split(Chr(13)).ToList
+                tools = language.Split(Chr(36))(2).Split(vbCr).ToList
                 For i As Integer = 0 To tools.Count - 2
-                    ComboBox1.Items.Add(tools(i).Trim(Chr(10)))
+                    ComboBox1.Items.Add(tools(i).Trim(vbLf))
                 Next
                 Dim geb As String() =
-                    language.Split(Chr(36))(3).Split(Chr(13))
+                    language.Split(Chr(36))(3).Split(vbCr)
                 For i As Integer = 0 To geb.Count - 1
-                    gebaude.Add(geb(i).Trim(Chr(10)))
+                    gebaude.Add(geb(i).Trim(vbLf))
                 Next
                 Dim tru As String() =
-                    language.Split(Chr(36))(4).Split(Chr(13))
+                    language.Split(Chr(36))(4).Split(vbCr)
                 For i As Integer = 0 To tru.Count - 1
-                    truppens.Add(tru(i).Trim(Chr(10)))
+                    truppens.Add(tru(i).Trim(vbLf))
                 Next
                 Dim rd As String() =
-                    language.Split(Chr(36))(5).Split(Chr(13))
+                    language.Split(Chr(36))(5).Split(vbCr)
                 For i As Integer = 0 To rd.Count - 1
-                    radio.Add(rd(i).Split(Chr(124))(0).Trim(Chr(10)),
-                    {rd(i).Split(Chr(124))(1).Trim(Chr(10)),
-                    rd(i).Split(Chr(124))(2).Trim(Chr(10))})
+                    radio.Add(rd(i).Split(Chr(124))(0).Trim(vbLf),
+                    {rd(i).Split(Chr(124))(1).Trim(vbLf),
+                    rd(i).Split(Chr(124))(2).Trim(vbLf)})
                 Next
             End If
             If My.Computer.FileSystem.
