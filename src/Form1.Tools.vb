@@ -135,18 +135,18 @@ Partial Public Class Form1
                     ReadAllText("aktub.tkf").
                     Split(Chr(5))
                 For i As Int16 = 0 To load.Count - 2
-                    cost(0) = 123
-                    cost(1) = load(i).Split(Chr(3))(0)
-                    cost(2) = load(i).Split(Chr(3))(1)
+                    restoredAccount(0) = 123
+                    restoredAccount(1) = load(i).Split(Chr(3))(0)
+                    restoredAccount(2) = load(i).Split(Chr(3))(1)
                     Button12_Click(Button12, EventArgs.Empty)
                 Next
-                cost(0) = ""
+                restoredAccount(0) = ""
             End If
             If My.Computer.FileSystem.
                 FileExists("def.tkf") Then
                 deflist = My.Computer.FileSystem.
                     ReadAllText("def.tkf").Split(Chr(2)).ToList
-                atter()
+                addServers()
             End If
             If sets.defacc <> "" Then
                 ComboBox2.SelectedItem = sets.defacc
@@ -203,7 +203,7 @@ Partial Public Class Form1
                 Contains(ComboBox2.Text) Then
                 If (MsgBox(basestr(0), MsgBoxStyle.YesNo) = MsgBoxResult.Yes) Then
                     deflist.Add(ComboBox2.Text)
-                    atter()
+                    addServers()
                 End If
             End If
 
@@ -214,7 +214,7 @@ Partial Public Class Form1
         End Try
     End Sub
 
-    Public Sub atter()
+    Public Sub addServers()
         Try
             For i As Int16 = 0 To deflist.Count - 1
                 If Not ComboBox2.Items.
@@ -246,15 +246,15 @@ Partial Public Class Form1
     End Sub
 
     Private Sub PictureBox2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PictureBox2.Click
-        sndrex.Dispose()
+        slideSound.Dispose()
         If Panel1.Width = 0 Then
             richtung = True
-            sndrex.Stream = My.Resources.door_creak_1
+            slideSound.Stream = My.Resources.door_creak_1
         Else
             richtung = False
-            sndrex.Stream = My.Resources.crunch
+            slideSound.Stream = My.Resources.crunch
         End If
-        If sets.sound Then sndrex.Play()
+        If sets.sound Then slideSound.Play()
 
         zoomer = 0
         zwi = 0
@@ -412,7 +412,7 @@ Partial Public Class Form1
                     ComboBox7.SelectedIndex = 0
                 Case 3
                     Panel8.Visible = True
-                    auter()
+                    startTour()
                     lister()
                 Case 4
                     Panel9.Visible = True

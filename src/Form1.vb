@@ -25,8 +25,8 @@ Partial Public Class Form1
     Private gebaude As New List(Of String)
     Private truppens As New List(Of String)
     Private radio As New Dictionary(Of String, String())
-    Private cost(2) As String
-    Private sndrex As New Media.SoundPlayer
+    Private restoredAccount(2) As String
+    Private slideSound As New Media.SoundPlayer
     Private richtung As Boolean
     Private zoomer As Integer
     Private zwi As Integer
@@ -203,8 +203,8 @@ Partial Public Class Form1
     End Sub
 
 
-    Public Sub auter()
-        ' Opening tool 3 on a page that is already loaded starts the tour of ListBox2.
+    Public Sub startTour()
+        ' Opening the pages tool on a page that is already loaded starts the tour of ListBox2.
         If WebBrowser1.Url IsNot Nothing And Timer3.Enabled = False Then Timer3.Start()
     End Sub
 
@@ -215,11 +215,11 @@ Partial Public Class Form1
 
     Private Sub Button12_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button12.Click
         Try
-            ' cost(0) = "123" marks an entry restored from aktub.tkf, otherwise the current session is kept.
+            ' restoredAccount(0) = "123" marks an entry restored from aktub.tkf, otherwise the current session is kept.
             Dim lab As New Label
-            If cost(0) = "123" Then
-                lab.Text = cost(1)
-                cooks.Add(cost(2))
+            If restoredAccount(0) = "123" Then
+                lab.Text = restoredAccount(1)
+                cooks.Add(restoredAccount(2))
             Else
                 lab.Text = ComboBox2.Text
                 cooks.Add(WebBrowser1.Document.Cookie)
