@@ -114,7 +114,7 @@ Partial Public Class Form1
                 Dim rd As String() =
                     language.Split(Chr(36))(5).Split(vbCr)
                 For i As Integer = 0 To rd.Count - 1
-                    radio.Add(rd(i).Split(Chr(124))(0).Trim(vbLf),
+                    troopStats.Add(rd(i).Split(Chr(124))(0).Trim(vbLf),
                     {rd(i).Split(Chr(124))(1).Trim(vbLf),
                     rd(i).Split(Chr(124))(2).Trim(vbLf)})
                 Next
@@ -546,7 +546,7 @@ Partial Public Class Form1
     Private Sub Button6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button6.Click
         Try
             ' The slowest checked troop sets the speed (fields per hour).
-            Dim speed As Double = CheckedListBox1.CheckedItems.Cast(Of String).Min(Function(t) CDbl(radio(t)(0)))
+            Dim speed As Double = CheckedListBox1.CheckedItems.Cast(Of String).Min(Function(t) CDbl(troopStats(t)(0)))
             Dim secs As Long = Math.Round(CDbl(TextBox13.Text) / speed * 3600)
             TextBox14.Text = Zeit(secs)
             TextBox15.Text = Now.AddSeconds(If(RadioButton4.Checked, 2 * secs, secs)).ToString("HH:mm:ss")
@@ -557,7 +557,7 @@ Partial Public Class Form1
 
     Private Sub Button7_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button7.Click
         Try
-            Label21.Text = CheckedListBox1.CheckedItems.Cast(Of String).Sum(Function(t) CLng(radio(t)(1))) * NumericUpDown3.Value
+            Label21.Text = CheckedListBox1.CheckedItems.Cast(Of String).Sum(Function(t) CLng(troopStats(t)(1))) * NumericUpDown3.Value
         Catch ex As Exception
             MsgBox(basestr(26) & ex.ToString)
         End Try

@@ -24,7 +24,7 @@ Partial Public Class Form1
     Private cooks As New List(Of String)
     Private gebaude As New List(Of String)
     Private truppens As New List(Of String)
-    Private radio As New Dictionary(Of String, String())
+    Private troopStats As New Dictionary(Of String, String())
     Private restoredAccount(2) As String
     Private slideSound As New Media.SoundPlayer
     Private richtung As Boolean
